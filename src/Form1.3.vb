@@ -530,6 +530,14 @@ Partial Public Class Form1
 
     End Sub
 
+    ' 拖动裁剪框：按鼠标移动的距离平移
+    Private Sub PictureBox_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles pictureBox.MouseMove
+        If Not isDragging Then Exit Sub
+        cropRect.Offset(e.X - dragStartPoint.X, e.Y - dragStartPoint.Y)
+        dragStartPoint = e.Location
+        pictureBox.Invalidate()
+    End Sub
+
 
     Private Sub setexcelsave()
 

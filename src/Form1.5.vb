@@ -570,6 +570,11 @@ Partial Public Class Form1
         End Try
     End Function
 
+    ' 文件名不能为空，也不能含文件名不允许的字符
+    Private Function IsValidFileName(ByVal name As String) As Boolean
+        Return Not String.IsNullOrWhiteSpace(name) AndAlso name.IndexOfAny(Path.GetInvalidFileNameChars()) < 0
+    End Function
+
 #Region "输入电子表格布局操作"
 
     Private Sub phsjCobBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles phsjCobBox1.SelectedIndexChanged

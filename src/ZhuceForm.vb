@@ -342,6 +342,31 @@ Friend Structure SRB_IO_CONTROL
     Private Sub endpro()
         If errcs > 2 Then End
     End Sub
+    ' 注册码 = 由机器码算出的开头部分 & 带照相量的中间部分 & 识别码部分（getsbm1）。
+    Private EncryptionKey As Integer
+
+    Private Function Encjqm(ByVal jqm As String) As String
+        Return tojamzcf(jqm)
+    End Function
+
+    ''' <summary>中间部分所带的照相量，用 EncryptionKey 解开；解不开时为 0。</summary>
+    Private Function DecryptString(ByVal s As String) As Integer
+        Try
+            Return CInt(New Simple3Des(CStr(EncryptionKey)).DecryptData(s))
+        Catch
+            Return 0
+        End Try
+    End Function
+
+    ''' <summary>每个注册码结尾的部分。</summary>
+    Private Function getsbm1() As String
+        Return tojamzcf(StrReverse(My.Application.Info.AssemblyName))
+    End Function
+
+    ''' <summary>重新注册前要输入的识别码，由已注册的机器码部分算出。</summary>
+    Private Function getsbm() As String
+        Return tojamz1(zcjqmrd(), getsbm1())
+    End Function
     Private Sub Labxyl_Click(sender As System.Object, e As System.EventArgs) Handles Labxyl.Click
 
     End Sub
