@@ -288,7 +288,6 @@ Partial Public Class Form1
             End Using
 
             imageToSave.Dispose()
-            picdisBox.ImageLocation = phfilenametxt
             ' savephcg is 1 after a successful save and 0 after an error.
             savephcg = 1
         Catch ex As Exception
@@ -307,6 +306,7 @@ Partial Public Class Form1
                 savePath = folderBrowserDialog.SelectedPath
                 lblPath.Text = "保存路径: " & savePath
                 pathTexBox.Text = savePath
+                phname = phgetname(0)
             End If
         End Using
     End Sub

@@ -50,7 +50,7 @@ Partial Public Class Form1
         fpath = FileFullPath.Substring(FileFullPath.LastIndexOf(".") + 1, ext)
         '获取文件的扩展名
         If fpath = "xls" Or fpath = "xls".ToUpper = True Then
-            strConn = "Provider=Microsoft.Jet.OleDb.4.0;data source=" + FileFullPath + ";Extended Properties='Excel 8.0; HDR=NO; IMEX=0'"
+            strConn = "Provider=Microsoft.Jet.OleDb.4.0;data source=" + FileFullPath + ";Extended Properties='Excel 8.0; HDR=YES; IMEX=0'"
         End If
         If fpath = "xlsx" Or fpath = "xlsx".ToUpper = True Then
             strConn = "Provider=Microsoft.Ace.OleDb.12.0;data source=" + FileFullPath + ";Extended Properties='Excel 12.0; HDR=YES; Xml;IMEX=0'"
