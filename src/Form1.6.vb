@@ -33,13 +33,13 @@ Partial Public Class Form1
 
         End If
         Dim dsjz2 As String = upstr
-        ' An index past the last column falls back to column 0, so the SET clause then targets the
-        ' first column.
+        ' An index past the last column ("不标记") falls back to column 0, so the column lookups below
+        ' stay valid; a "不标记" column is not written.
         If cbdsj2 > dt.Columns.Count - 1 Then cbdsj2 = 0
         If cbdsj1 > dt.Columns.Count - 1 Then cbdsj1 = 0
         ' Grid row 0 is the header, so grid row rac corresponds to DataTable row rac - 1.
-        dt.Rows(rac - 1)(cbdsj2) = "已照相"
-        dt.Rows(rac - 1)(cbdsj1) = dsjz2
+        If cbowrfed.Text <> "不标记" Then dt.Rows(rac - 1)(cbdsj2) = "已照相"
+        If cbowrfnm.Text <> "不标记" Then dt.Rows(rac - 1)(cbdsj1) = dsjz2
 
         Dim strConn As String = ""
         Dim ext As Integer

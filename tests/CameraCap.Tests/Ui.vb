@@ -111,12 +111,17 @@ Public Module Ui
     End Sub
 
     Private Function Field(ByVal target As Object, ByVal name As String) As Object
-        Dim found As FieldInfo = target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
-        Return If(found Is Nothing, Nothing, found.GetValue(target))
+        Dim type As Type = target.GetType()
+        While type IsNot Nothing
+            Dim found As FieldInfo = type.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+            If found IsNot Nothing Then Return found.GetValue(target)
+            type = type.BaseType
+        End While
+        Return Nothing
     End Function
 
     Private Sub AnswerDialog(ByVal sender As Object, ByVal e As EventArgs)
-        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
         If dialog Is Nothing Then Return
         Dim answer As Object = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
         Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
