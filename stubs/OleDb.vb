@@ -59,7 +59,7 @@ Namespace Global.System.Data.OleDb
 
         Friend Function Sheet(ByVal tableName As String) As ISheet
             Dim found As ISheet = Workbook.GetSheet(tableName.Trim("["c, "]"c, "'"c).TrimEnd("$"c))
-            If found Is Nothing Then Throw New OleDbException("找不到工作表: " & tableName)
+            If found Is Nothing Then Throw New InvalidOperationException("找不到工作表: " & tableName)
             Return found
         End Function
 
@@ -133,14 +133,6 @@ Namespace Global.System.Data.OleDb
         End Sub
     End Class
 
-    Public Class OleDbException
-        Inherits Exception
-
-        Public Sub New(ByVal message As String)
-            MyBase.New(message)
-        End Sub
-    End Class
-
     Public Class OleDbParameterCollection
         Inherits List(Of Object)
 
@@ -165,7 +157,7 @@ Namespace Global.System.Data.OleDb
 
         Friend Function ExecuteTable() As DataTable
             Dim query As Match = Regex.Match(commandText, "^SELECT\s+(?:TOP\s+(\d+)\s+)?\*\s+FROM\s+(\[+.+?\]+)$", RegexOptions.IgnoreCase)
-            If Not query.Success Then Throw New OleDbException("不支持的语句: " & commandText)
+            If Not query.Success Then Throw New InvalidOperationException("不支持的语句: " & commandText)
             Dim top As Integer = If(query.Groups(1).Success, CInt(query.Groups(1).Value), 0)
             Return connection.ReadSheet(connection.Sheet(query.Groups(2).Value), top)
         End Function
@@ -177,11 +169,11 @@ Namespace Global.System.Data.OleDb
         ''' <summary>Runs the UPDATE on every row whose key matches and writes the file back.</summary>
         Public Function ExecuteNonQuery() As Integer
             Dim update As Match = Regex.Match(commandText, "^UPDATE\s+(\[.+?\])\s+SET\s+(.+?)\s+WHERE\s+\[(.+?)\]\s*=\s*\?$", RegexOptions.IgnoreCase)
-            If Not update.Success Then Throw New OleDbException("不支持的语句: " & commandText)
+            If Not update.Success Then Throw New InvalidOperationException("不支持的语句: " & commandText)
             Dim sheet As ISheet = connection.Sheet(update.Groups(1).Value)
             Dim table As DataTable = connection.ReadSheet(sheet, 0)
             Dim targets As MatchCollection = Regex.Matches(update.Groups(2).Value, "\[(.+?)\]\s*=\s*\?")
-            If Parameters.Count <> targets.Count + 1 Then Throw New OleDbException("参数个数不符")
+            If Parameters.Count <> targets.Count + 1 Then Throw New InvalidOperationException("参数个数不符")
 
             Dim firstData As Integer = If(connection.HasHeader, sheet.FirstRowNum + 1, sheet.FirstRowNum)
             Dim keyValue As String = Convert.ToString(Parameters(targets.Count))
