@@ -18,7 +18,7 @@ Namespace Global.System.Data.OleDb
         Implements IDisposable
 
         Private ReadOnly dataSource As String
-        Friend ReadOnly HasHeader As Boolean
+        Private ReadOnly HasHeader As Boolean
         Friend Workbook As IWorkbook
 
         Public Sub New(ByVal connectionString As String)
@@ -70,7 +70,7 @@ Namespace Global.System.Data.OleDb
         ''' </summary>
         Friend Function ReadSheet(ByVal sheet As ISheet, ByVal topRows As Integer) As DataTable
             Dim formatter As New DataFormatter()
-            Dim firstData As Integer = If(HasHeader, sheet.FirstRowNum + 1, sheet.FirstRowNum)
+            Dim firstData As Integer = FirstDataRow(sheet)
             Dim colCount As Integer = 0
             For r As Integer = sheet.FirstRowNum To sheet.LastRowNum
                 If sheet.GetRow(r) IsNot Nothing Then colCount = Math.Max(colCount, sheet.GetRow(r).LastCellNum)
@@ -110,6 +110,11 @@ Namespace Global.System.Data.OleDb
                 result.Rows.Add(values)
             Next
             Return result
+        End Function
+
+        ''' <summary>The sheet row of the first data row: the header row, if any, comes before it.</summary>
+        Friend Function FirstDataRow(ByVal sheet As ISheet) As Integer
+            Return If(HasHeader, sheet.FirstRowNum + 1, sheet.FirstRowNum)
         End Function
 
         ''' <summary>A cell that holds a value, or Nothing for an empty one.</summary>
@@ -175,7 +180,7 @@ Namespace Global.System.Data.OleDb
             Dim targets As MatchCollection = Regex.Matches(update.Groups(2).Value, "\[(.+?)\]\s*=\s*\?")
             If Parameters.Count <> targets.Count + 1 Then Throw New InvalidOperationException("参数个数不符")
 
-            Dim firstData As Integer = If(connection.HasHeader, sheet.FirstRowNum + 1, sheet.FirstRowNum)
+            Dim firstData As Integer = connection.FirstDataRow(sheet)
             Dim keyValue As String = Convert.ToString(Parameters(targets.Count))
             Dim changed As Integer = 0
             For i As Integer = 0 To table.Rows.Count - 1
