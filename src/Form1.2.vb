@@ -240,7 +240,7 @@ Partial Public Class Form1
                 videoSource.WaitForStop()
             End If
             ' 添加事件处理
-            AddHandler videoSource.NewFrame, AddressOf VideoSource_NewFrame
+            AddHandler videoSource.NewFrame, AddressOf VideoSource_NewFrame_Optimized
 
             ' 设置帧率
             videoSource.DesiredFrameRate = 20
@@ -278,6 +278,7 @@ Partial Public Class Form1
             Next
 
             If highestCapability IsNot Nothing Then
+                videoSource.VideoResolution = highestCapability
             End If
         Catch ex As Exception
             ' A failure here is only logged, and the camera still starts.
@@ -289,7 +290,7 @@ Partial Public Class Form1
         ' 停止视频源
         If videoSource IsNot Nothing AndAlso videoSource.IsRunning Then
             ' 移除事件处理程序
-            RemoveHandler videoSource.NewFrame, AddressOf VideoSource_NewFrame
+            RemoveHandler videoSource.NewFrame, AddressOf VideoSource_NewFrame_Optimized
 
             videoSource.SignalToStop()
             videoSource.WaitForStop()

@@ -89,6 +89,7 @@ Partial Public Class Form1
             If selectedCapability Is Nothing Then
                 selectedCapability = capabilities(0)
             End If
+            videoSource.VideoResolution = selectedCapability
         Catch ex As Exception
             Console.WriteLine("设置分辨率失败: " & ex.Message)
         End Try
@@ -119,7 +120,9 @@ Partial Public Class Form1
             ' 释放之前的原始图像（如果有）
             If originalCapturedImage IsNot Nothing Then originalCapturedImage.Dispose()
             ' 保存原始图像（不缩放）
-            originalCapturedImage = CType(currentFrame.Clone(), Bitmap)
+            SyncLock frameLock
+                originalCapturedImage = CType(currentFrame.Clone(), Bitmap)
+            End SyncLock
             ' 显示缩放后的图像
             If pictureBox.Image IsNot Nothing Then pictureBox.Image.Dispose()
             ' The display gets a separate clone so disposing pictureBox.Image later leaves
@@ -207,7 +210,10 @@ Partial Public Class Form1
                 ' 显示裁剪后的图像（基于目标尺寸）
                 If pictureBox.Image IsNot Nothing Then pictureBox.Image.Dispose()
                 ' currentFrame now holds the crop until the next live frame replaces it.
-                currentFrame = CType(croppedImage.Clone(), Bitmap)
+                SyncLock frameLock
+                    If currentFrame IsNot Nothing Then currentFrame.Dispose()
+                    currentFrame = CType(croppedImage.Clone(), Bitmap)
+                End SyncLock
 
                 ' Each control gets its own clone, so disposing a control's image never touches
                 ' croppedImage.
@@ -288,6 +294,7 @@ Partial Public Class Form1
             End Using
 
             imageToSave.Dispose()
+            If imageToSave Is croppedImage Then croppedImage = Nothing Else originalCapturedImage = Nothing
             ' savephcg is 1 after a successful save and 0 after an error.
             savephcg = 1
         Catch ex As Exception

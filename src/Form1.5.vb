@@ -276,7 +276,8 @@ Partial Public Class Form1
         If String.IsNullOrEmpty(value) Then
             Return False
         End If
-        Return IsNumeric(value)
+        ' Only a plain invariant number may go into the expression unquoted.
+        Return Decimal.TryParse(value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, Nothing)
     End Function
     Private Sub Butsx_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Butsx.Click
         ApplyAdvancedFilter()
@@ -315,19 +316,19 @@ Partial Public Class Form1
             Dim sqlCommand As String
             Dim ole As OleDbCommand
             conn.Open()
-            ' A name that already ends in "$" is used as it stands. Any other name is wrapped as
-            ' [name$] before it is embedded in the SQL.
+            ' A name that already ends in "$" is used as it stands. Any other name gets "$"; the
+            ' SQL below adds the brackets.
             If Not sheetName.EndsWith("$") Then
-                sheetName = "[" & sheetName & "$]"
+                sheetName = sheetName & "$"
             End If
 
             ' 参考Excel工作表的列名
             colname = GetColumnNameByIndex(conn, sheetName, columnIndex + 1) ' 注意列索引从0开始，Excel列名从1开始
             keyname = GetColumnNameByIndex(conn, sheetName, cbokey.SelectedIndex + 1)
             ' The column names taken from the sheet are replaced by Jet's default F-names here, so
-            ' the UPDATE addresses columns by position and not by header text.
-            colname = "F" & columnIndex
-            keyname = "F" & cbokey.SelectedIndex
+            ' the UPDATE addresses columns by position and not by header text. They start at F1.
+            colname = "F" & (columnIndex + 1)
+            keyname = "F" & (cbokey.SelectedIndex + 1)
             If Not String.IsNullOrEmpty(colname) Then
                 ' 使用参数化查询避免SQL注入
                 sqlCommand = "UPDATE [" & sheetName & "] SET [" & colname & "]=? where [" & keyname & "]='" & rowIndex & "'"

@@ -61,7 +61,7 @@ Partial Public Class Form1
         Dim cmd As OleDbCommand = Nothing
         Dim nResult As Integer = -1
 
-        ' Any failure below is caught and leaves nResult at -1. This includes an empty connection
+        ' Any failure below is shown and leaves nResult at -1. This includes an empty connection
         ' string for an extension other than xls or xlsx.
         Try
             Dim tableName1 As String = dt.Columns(cbdsj2).ColumnName
@@ -96,6 +96,7 @@ Partial Public Class Form1
             cmd.Parameters.AddWithValue("@p3", rowKeyValue)
             nResult = cmd.ExecuteNonQuery
         Catch ex As Exception
+            MessageBox.Show("写入Excel时出错: " & ex.Message)
 
         Finally
             If Not cnn Is Nothing AndAlso cnn.State = ConnectionState.Open Then
@@ -133,9 +134,9 @@ Partial Public Class Form1
         Dim rowIndex As Long
         Dim q As String = "已照相"
         Dim k As String = Grid1.Cell(rac, cbokey.SelectedIndex + 1).Text
-        ' -4162 is Excel's xlUp. This finds the last non-empty cell in column A, and the scan
-        ' starts at row 2 to skip the header.
-        Dim rng As Long = xlSheet.Cells(xlSheet.Rows.Count, 1).End(-4162).Row
+        ' -4162 is Excel's xlUp. This finds the last non-empty cell in the key column, and the
+        ' scan starts at row 2 to skip the header.
+        Dim rng As Long = xlSheet.Cells(xlSheet.Rows.Count, cbokey.SelectedIndex + 1).End(-4162).Row
         For rowIndex = 2 To rng
             '如果寻址的值等于关键字 那么就更新数据
             If xlSheet.Cells(rowIndex, cbokey.SelectedIndex + 1).Value = k Then

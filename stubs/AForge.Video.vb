@@ -67,6 +67,8 @@ Namespace Global.AForge.Video.DirectShow
         Private stopEvent As ManualResetEvent
 
         Public Property DesiredFrameRate As Integer = 30
+        ''' <summary>The frame size delivered; until it is set, the picture's own size.</summary>
+        Public Property VideoResolution As VideoCapabilities
         Public ReadOnly Property VideoCapabilities As VideoCapabilities()
 
         Public Event NewFrame As AForge.Video.NewFrameEventHandler
@@ -111,7 +113,7 @@ Namespace Global.AForge.Video.DirectShow
             Dim interval As Integer = 1000 \ Math.Max(1, DesiredFrameRate)
             Using source As New Bitmap(picturePath)
                 Do
-                    Using frame As New Bitmap(source)
+                    Using frame As New Bitmap(source, If(VideoResolution Is Nothing, source.Size, VideoResolution.FrameSize))
                         RaiseEvent NewFrame(Me, New AForge.Video.NewFrameEventArgs(frame))
                     End Using
                 Loop Until stopEvent.WaitOne(interval)

@@ -16,6 +16,9 @@ Public Class CameraTests
                    Ui.Click(form.btnStartCamera)
                    Assert.Equal(New Size(1280, 960), form.pictureBox.Image.Size)
                    Assert.Equal("摄像头运行中 - 图片摄像头 camera.png", form.lblStatus1.Text)
+                   Ui.Click(form.btnCapture)
+                   Ui.Click(form.btnCapture)
+                   Assert.Equal(New Size(1280, 960), form.pictureBox.Image.Size)
                    Ui.Click(form.btnStopCamera)
                    Assert.Equal("摄像头已停止", form.lblStatus1.Text)
                    Ui.Click(form.btnStartCamera)
@@ -54,6 +57,9 @@ Public Class CameraTests
                        Assert.Equal(New Size(295, 413), photo.Size)
                    End Using
                    Assert.Equal("打印版照片已保存: 295x413像素 (300dpi)", form.lblStatus1.Text)
+                   form.atxtText.Text = "TEXT"
+                   Ui.Click(form.btnAddText)
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.StartsWith("添加文字时出错"))
                    form.Close()
                End Sub)
     End Sub

@@ -33,7 +33,8 @@ Public Class ExcelTests
     Public Sub OpeningASheetShowsItsSizeAndFillsTheColumnLists()
         Ui.Run(Sub()
                    Dim form As Form1 = Ui.NewForm()
-                   Ui.OpenSheet(form, Ui.MakePeople("名单.xlsx"))
+                   Dim file As String = Ui.MakePeople("名单.xlsx")
+                   Ui.OpenSheet(form, file)
                    Assert.Equal("工作表:名单 | 数据: 5 行 × 5 列", form.lblStatus.Text)
                    Dim columns As String() = {"学号", "姓名", "班级", "状态", "照片"}
                    Assert.Equal(columns, form.cboField.Items.Cast(Of String)())
@@ -41,6 +42,10 @@ Public Class ExcelTests
                    Assert.Equal(columns.Append("不使用"), form.texCobBox2.Items.Cast(Of String)())
                    Assert.Equal(columns.Append("不标记"), form.cbowrfed.Items.Cast(Of String)())
                    Assert.Equal(columns, form.cbokey.Items.Cast(Of String)())
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.StartsWith("打开工作表时出错"))
+                   IO.File.Delete(file)
+                   Ui.Click(form.btnOpen)
+                   Assert.StartsWith("打开工作表时出错: ", Ui.Messages.Last())
                    form.Close()
                End Sub)
     End Sub
@@ -71,6 +76,7 @@ Public Class ExcelTests
                    For Each condition In {("姓名", "不等于", "张三", {"李四", "王五", "赵六", "孙七"}),
                                        ("姓名", "包含", "三", {"张三"}),
                                        ("学号", "大于", "9", {"赵六", "孙七"}),
+                                       ("学号", "小于", "1,000", {"张三", "李四", "王五", "赵六", "孙七"}),
                                        ("班级", "为空", "一班", {"赵六"})}
                        form.cboField.SelectedItem = condition.Item1
                        form.cboOperator.SelectedItem = condition.Item2
@@ -141,6 +147,25 @@ Public Class ExcelTests
             Assert.Equal({"9", "王五", "一班", "", ""}, rows(3))
             Assert.Equal(6, rows.Count)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub AMarkThatCannotBeWrittenSaysSo()
+        Dim file As String = Ui.MakePeople("名单.xlsx")
+        Ui.Run(Sub()
+                   Dim form As Form1 = Ui.NewForm()
+                   Ui.OpenSheet(form, file)
+                   form.phonameCobBox.SelectedIndex = 1
+                   form.checfed.Checked = True
+                   form.cbokey.SelectedItem = "学号"
+                   form.cbowrfed.SelectedItem = "状态"
+                   form.cbowrfnm.SelectedItem = "照片"
+                   IO.File.Delete(file)
+                   Ui.TakePhoto(form, "一寸")
+                   Ui.Click(form.btnSave)
+                   Assert.Contains(Ui.Messages, Function(m) m.StartsWith("写入Excel时出错: "))
+                   form.Close()
+               End Sub)
     End Sub
 
     <Fact>
