@@ -116,24 +116,25 @@ Partial Public Class Form1
     End Sub
 
     Private Sub CaptureImage()
-        If currentFrame IsNot Nothing Then
-            ' 释放之前的原始图像（如果有）
-            If originalCapturedImage IsNot Nothing Then originalCapturedImage.Dispose()
-            ' 保存原始图像（不缩放）
-            SyncLock frameLock
+        ' The frame lock keeps the camera thread from replacing currentFrame during the capture.
+        SyncLock frameLock
+            If currentFrame IsNot Nothing Then
+                ' 释放之前的原始图像（如果有）
+                If originalCapturedImage IsNot Nothing Then originalCapturedImage.Dispose()
+                ' 保存原始图像（不缩放）
                 originalCapturedImage = CType(currentFrame.Clone(), Bitmap)
-            End SyncLock
-            ' 显示缩放后的图像
-            If pictureBox.Image IsNot Nothing Then pictureBox.Image.Dispose()
-            ' The display gets a separate clone so disposing pictureBox.Image later leaves
-            ' originalCapturedImage intact.
-            pictureBox.Image = CType(originalCapturedImage.Clone(), Bitmap)
-            btnCrop.Enabled = True
-            btnSave.Enabled = True
-            btnAddText.Enabled = True
-            lblStatus1.Text = ""
-            lblStatus1.Text = "照片已捕获，可进行裁剪和保存"
-        End If
+                ' 显示缩放后的图像
+                If pictureBox.Image IsNot Nothing Then pictureBox.Image.Dispose()
+                ' The display gets a separate clone so disposing pictureBox.Image later leaves
+                ' originalCapturedImage intact.
+                pictureBox.Image = CType(originalCapturedImage.Clone(), Bitmap)
+                btnCrop.Enabled = True
+                btnSave.Enabled = True
+                btnAddText.Enabled = True
+                lblStatus1.Text = ""
+                lblStatus1.Text = "照片已捕获，可进行裁剪和保存"
+            End If
+        End SyncLock
     End Sub
 
     Private Function GetTargetPixelWidth() As Integer
@@ -320,7 +321,12 @@ Partial Public Class Form1
 
     Private Sub AddTextToImage(ByVal lf As Integer, ByVal tp As Integer)
         ' Text is drawn only when croppedImage exists, even though this check tests currentFrame.
-        If currentFrame IsNot Nothing AndAlso Not String.IsNullOrEmpty(atxtText.Text) Then
+        ' Read under the frame lock, since the camera thread briefly sets currentFrame to Nothing.
+        Dim hasFrame As Boolean
+        SyncLock frameLock
+            hasFrame = currentFrame IsNot Nothing
+        End SyncLock
+        If hasFrame AndAlso Not String.IsNullOrEmpty(atxtText.Text) Then
             Try
                 ' 在裁剪后的图片上添加文字
                 If croppedImage IsNot Nothing Then
