@@ -591,6 +591,7 @@ Partial Public Class Form1
 
         groupE.AddOrUpdateItem("wrfell", cbowrfed.SelectedIndex)
         groupE.AddOrUpdateItem("keyfell", cbokey.SelectedIndex)
+        groupE.AddOrUpdateItem("wrfnm", cbowrfnm.SelectedIndex)
         ' Booleans are stored as the strings "True" and "False".
         groupE.AddOrUpdateItem("wfelche", IIf(checfed.Checked = True, "True", "False"))
 

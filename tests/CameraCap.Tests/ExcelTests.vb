@@ -181,6 +181,7 @@ Public Class ExcelTests
                    form.phonameCobBox.SelectedIndex = 1
                    form.rbPrint.Checked = True
                    form.SizeCobBox.SelectedItem = "二寸"
+                   form.cbowrfnm.SelectedItem = "照片"
                    form.Close()
                End Sub)
         Assert.True(IO.File.Exists(Path.Combine(Ui.SettingsFolder, "Settings.xml")))
@@ -193,6 +194,7 @@ Public Class ExcelTests
                    Assert.Equal(1, form.phonameCobBox.SelectedIndex)
                    Assert.True(form.rbPrint.Checked)
                    Assert.Equal("二寸", form.SizeCobBox.Text)
+                   Assert.Equal("照片", form.cbowrfnm.Text)
                    Assert.Equal("保存路径: " & folder, form.lblPath.Text)
                    Ui.TakePhoto(form, "一寸")
                    Ui.Click(form.btnSave)
