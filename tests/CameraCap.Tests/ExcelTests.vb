@@ -3,6 +3,14 @@ Public Class ExcelTests
         Return Enumerable.Range(1, form.Grid1.Rows - 1).Select(Function(r) form.Grid1.Cell(r, 2).Text).ToArray()
     End Function
 
+    ''' <summary>Turns on the write-back: 已照相 into 状态 and the file name into 照片, rows found by 学号.</summary>
+    Private Shared Sub MarkByStudentNumber(ByVal form As Form1)
+        form.checfed.Checked = True
+        form.cbokey.SelectedItem = "学号"
+        form.cbowrfed.SelectedItem = "状态"
+        form.cbowrfnm.SelectedItem = "照片"
+    End Sub
+
     <Fact>
     Public Sub BrowsingListsTheWorkbooksSheets()
         Ui.Run(Sub()
@@ -130,10 +138,7 @@ Public Class ExcelTests
                        form.phonameCobBox.SelectedIndex = 0
                        form.phsjCobBox1.SelectedItem = "姓名"
                        form.phsjCobBox2.SelectedItem = "不使用"
-                       form.checfed.Checked = True
-                       form.cbokey.SelectedItem = "学号"
-                       form.cbowrfed.SelectedItem = "状态"
-                       form.cbowrfnm.SelectedItem = "照片"
+                       MarkByStudentNumber(form)
                        Ui.TakePhoto(form, "一寸")
                        Ui.Click(form.btnSave)
                        form.cbowrfnm.SelectedItem = "不标记"
@@ -156,10 +161,7 @@ Public Class ExcelTests
                    Dim form As Form1 = Ui.NewForm()
                    Ui.OpenSheet(form, file)
                    form.phonameCobBox.SelectedIndex = 1
-                   form.checfed.Checked = True
-                   form.cbokey.SelectedItem = "学号"
-                   form.cbowrfed.SelectedItem = "状态"
-                   form.cbowrfnm.SelectedItem = "照片"
+                   MarkByStudentNumber(form)
                    IO.File.Delete(file)
                    Ui.TakePhoto(form, "一寸")
                    Ui.Click(form.btnSave)
