@@ -65,18 +65,18 @@ Partial Public Class Form1
     Private Sub btnStartCamera_Click(sender As Object, e As EventArgs) Handles btnStartCamera.Click
         Call StartCamera()
         If pictureBox.Image IsNot Nothing Then
-            Call bb()
+            Call ReapplyDpiChoice()
         Else
             Dim waitTime As Integer = 0
             ' Polls at most 50 times, 100 ms apart, so the wait ends after about 5 seconds.
             ' DoEvents keeps the message loop running so the form can still update while this
-            ' handler blocks. bb() runs whether or not a frame arrived.
+            ' handler blocks. ReapplyDpiChoice() runs whether or not a frame arrived.
             While pictureBox.Image Is Nothing AndAlso waitTime < 5000
                 Thread.Sleep(100)
                 waitTime += 100
                 Application.DoEvents()
             End While
-            Call bb()
+            Call ReapplyDpiChoice()
         End If
     End Sub
     ''' <summary>
@@ -84,7 +84,7 @@ Partial Public Class Form1
     ''' other option and back. DPI_CheckedChanged then reapplies the current choice, and the option
     ''' that was checked ends checked again.
     ''' </summary>
-    Private Sub bb()
+    Private Sub ReapplyDpiChoice()
         If rbPrint.Checked Then
             rbScreen.Checked = True
             rbPrint.Checked = True

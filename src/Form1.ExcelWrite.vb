@@ -18,41 +18,40 @@ Partial Public Class Form1
     ''' </summary>
     ''' <param name="FileFullPath">文件全路径</param>
     ''' <returns>int 执行SQL语句后所影响的行数</returns>
-    Public Function ExecuteNonQueryToExcel(ByVal FileFullPath As String, ByVal SheetName As String, ByVal rac As String, ByVal ch As Boolean) As Integer
-        Grid1.Cell(rac, 1).ForeColor = Color.Blue
-        Grid1.Cell(rac, 1).FontBold = True
-        Grid1.Cell(rac, 0).Tag = "A"
+    Public Function ExecuteNonQueryToExcel(ByVal FileFullPath As String, ByVal SheetName As String, ByVal gridRow As String, ByVal writeBack As Boolean) As Integer
+        Grid1.Cell(gridRow, 1).ForeColor = Color.Blue
+        Grid1.Cell(gridRow, 1).FontBold = True
+        Grid1.Cell(gridRow, 0).Tag = "A"
         ' The grid row is highlighted and tagged "A" before this check, so it is marked even when
         ' the workbook is not written; the return value is then 0.
-        If Not ch Then Return 0
-        Dim cbdsj2 As Integer = cbowrfed.SelectedIndex '更新内容
-        Dim cbdsj1 As Integer = cbowrfnm.SelectedIndex
+        If Not writeBack Then Return 0
+        Dim markColumn As Integer = cbowrfed.SelectedIndex '更新内容
+        Dim nameColumn As Integer = cbowrfnm.SelectedIndex
         Dim upstr As String = phname
         If Not Chefmkzm.Checked Then
             upstr = System.IO.Path.GetFileNameWithoutExtension(phname)
 
         End If
-        Dim dsjz2 As String = upstr
         ' An index past the last column ("不标记") falls back to column 0, so the column lookups below
         ' stay valid; a "不标记" column is not written.
-        If cbdsj2 > dt.Columns.Count - 1 Then cbdsj2 = 0
-        If cbdsj1 > dt.Columns.Count - 1 Then cbdsj1 = 0
-        ' Grid row 0 is the header, so grid row rac corresponds to DataTable row rac - 1.
-        If cbowrfed.Text <> "不标记" Then dt.Rows(rac - 1)(cbdsj2) = "已照相"
-        If cbowrfnm.Text <> "不标记" Then dt.Rows(rac - 1)(cbdsj1) = dsjz2
+        If markColumn > dt.Columns.Count - 1 Then markColumn = 0
+        If nameColumn > dt.Columns.Count - 1 Then nameColumn = 0
+        ' Grid row 0 is the header, so grid row n corresponds to DataTable row n - 1.
+        If cbowrfed.Text <> "不标记" Then dt.Rows(gridRow - 1)(markColumn) = "已照相"
+        If cbowrfnm.Text <> "不标记" Then dt.Rows(gridRow - 1)(nameColumn) = upstr
 
         Dim strConn As String = ""
-        Dim ext As Integer
-        Dim fpath As String
+        Dim extensionLength As Integer
+        Dim extension As String
         ' Without a dot, LastIndexOf returns -1, and the whole path is taken as the extension.
         Dim pointpos As Integer = FileFullPath.LastIndexOf(".") + 1
-        ext = FileFullPath.Length - pointpos
-        fpath = FileFullPath.Substring(FileFullPath.LastIndexOf(".") + 1, ext)
+        extensionLength = FileFullPath.Length - pointpos
+        extension = FileFullPath.Substring(FileFullPath.LastIndexOf(".") + 1, extensionLength)
         '获取文件的扩展名
-        If fpath = "xls" Or fpath = "xls".ToUpper = True Then
+        If extension = "xls" Or extension = "xls".ToUpper = True Then
             strConn = "Provider=Microsoft.Jet.OleDb.4.0;data source=" + FileFullPath + ";Extended Properties='Excel 8.0; HDR=YES; IMEX=0'"
         End If
-        If fpath = "xlsx" Or fpath = "xlsx".ToUpper = True Then
+        If extension = "xlsx" Or extension = "xlsx".ToUpper = True Then
             strConn = "Provider=Microsoft.Ace.OleDb.12.0;data source=" + FileFullPath + ";Extended Properties='Excel 12.0; HDR=YES; Xml;IMEX=0'"
         End If
 
@@ -64,14 +63,14 @@ Partial Public Class Form1
         ' Any failure below is shown and leaves nResult at -1. This includes an empty connection
         ' string for an extension other than xls or xlsx.
         Try
-            Dim tableName1 As String = dt.Columns(cbdsj2).ColumnName
+            Dim markColumnName As String = dt.Columns(markColumn).ColumnName
             Dim str1 As String = "已照相"
-            Dim tableName As String = dt.Columns(cbdsj1).ColumnName
+            Dim nameColumnName As String = dt.Columns(nameColumn).ColumnName
             Dim rowKeyName As String = dt.Columns(cbokey.SelectedIndex).ColumnName
             ' Grid column 0 is the row header, so data column n sits at grid column n + 1.
-            Dim rowKeyValue As String = Grid1.Cell(rac, cbokey.SelectedIndex + 1).Text
-            Dim valueStr As String = "[" + tableName1 + "]=?"
-            Dim valueStr1 As String = "[" + tableName + "]=?"
+            Dim rowKeyValue As String = Grid1.Cell(gridRow, cbokey.SelectedIndex + 1).Text
+            Dim valueStr As String = "[" + markColumnName + "]=?"
+            Dim valueStr1 As String = "[" + nameColumnName + "]=?"
             Dim sqlstr As String = ""
             If cbowrfed.Text <> "不标记" And cbowrfnm.Text <> "不标记" Then
                 sqlstr = valueStr + "," + valueStr1
@@ -92,7 +91,7 @@ Partial Public Class Form1
             ' be added in the order the placeholders appear in the SET clause, then the key for
             ' the WHERE clause. The conditions here must match the branches that built sqlstr.
             If cbowrfed.Text <> "不标记" Then cmd.Parameters.AddWithValue("@p1", str1)
-            If cbowrfnm.Text <> "不标记" Then cmd.Parameters.AddWithValue("@p2", dsjz2)
+            If cbowrfnm.Text <> "不标记" Then cmd.Parameters.AddWithValue("@p2", upstr)
             cmd.Parameters.AddWithValue("@p3", rowKeyValue)
             nResult = cmd.ExecuteNonQuery
         Catch ex As Exception
@@ -128,19 +127,19 @@ Partial Public Class Form1
     ''' </summary>
     ''' <param name="FileFullPath"></param>
     ''' <param name="SheetName"></param>
-    ''' <param name="rac"></param>
+    ''' <param name="gridRow"></param>
     ''' <remarks></remarks>
-    Public Sub UpdateExcelWithCOM(ByVal FileFullPath As String, ByVal SheetName As String, ByVal rac As String)
+    Public Sub UpdateExcelWithCOM(ByVal FileFullPath As String, ByVal SheetName As String, ByVal gridRow As String)
         Dim rowIndex As Long
-        Dim q As String = "已照相"
-        Dim k As String = Grid1.Cell(rac, cbokey.SelectedIndex + 1).Text
+        Dim markText As String = "已照相"
+        Dim keyValue As String = Grid1.Cell(gridRow, cbokey.SelectedIndex + 1).Text
         ' -4162 is Excel's xlUp. This finds the last non-empty cell in the key column, and the
         ' scan starts at row 2 to skip the header.
-        Dim rng As Long = xlSheet.Cells(xlSheet.Rows.Count, cbokey.SelectedIndex + 1).End(-4162).Row
-        For rowIndex = 2 To rng
+        Dim lastRow As Long = xlSheet.Cells(xlSheet.Rows.Count, cbokey.SelectedIndex + 1).End(-4162).Row
+        For rowIndex = 2 To lastRow
             '如果寻址的值等于关键字 那么就更新数据
-            If xlSheet.Cells(rowIndex, cbokey.SelectedIndex + 1).Value = k Then
-                xlSheet.Cells(rowIndex, cbowrfed.SelectedIndex + 1).Value = q
+            If xlSheet.Cells(rowIndex, cbokey.SelectedIndex + 1).Value = keyValue Then
+                xlSheet.Cells(rowIndex, cbowrfed.SelectedIndex + 1).Value = markText
                 ' Only the first row with a matching key is updated.
                 Exit For
             End If
@@ -155,12 +154,12 @@ Partial Public Class Form1
 
     Private Sub cbokey_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cbokey.SelectedIndexChanged
         If checfed.Checked = False Then Exit Sub
-        Dim zh As New Collections.ArrayList
+        Dim seenKeys As New Collections.ArrayList
         For i = 1 To Grid1.Rows - 1
-            Dim cell1 As String = Grid1.Cell(i, cbokey.SelectedIndex + 1).Text
+            Dim key As String = Grid1.Cell(i, cbokey.SelectedIndex + 1).Text
             ' Empty cells are compared as values too, so two blank keys also trigger the warning.
-            If Not zh.Contains(cell1) Then
-                zh.Add(cell1)
+            If Not seenKeys.Contains(key) Then
+                seenKeys.Add(key)
             Else
                 MsgBox("此列不是符合主健列的要求,此列不能有相同的内容,应选择学号,编号等无相同内容的列")
                 Exit For
