@@ -309,7 +309,7 @@ Partial Public Class Form1
     ''' </summary>
     ''' <param name="value">值</param>
     Private Sub WriteToExcelCellOleDb(ByVal filePath As String, ByVal sheetName As String, ByVal rowIndex As Integer, ByVal columnIndex As Integer, ByVal value As String)
-        Dim connectionString As String = GetExcelConnectionStringno(filePath)
+        Dim connectionString As String = GetExcelConnectionStringNoHeader(filePath)
         Using conn As New OleDbConnection(connectionString)
             Dim colname As String
             Dim keyname As String
@@ -385,11 +385,8 @@ Partial Public Class Form1
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        Dim j As Integer
-        j = cbokey.SelectedIndex + 1
         Dim r As Integer = 5
-        Dim c As Integer = j
-        Dim cellValue As String = Grid1.Cell(r, c).Text
+        Dim cellValue As String = Grid1.Cell(r, cbokey.SelectedIndex + 1).Text
         WriteToExcelCellOleDb(excelFilePath, originalSheetName, CInt(cellValue), cbowrfed.SelectedIndex, "已照相")
     End Sub
 
@@ -401,18 +398,14 @@ Partial Public Class Form1
         ' Index 0 reuses the photo name, index 1 builds the text from columns, and index 2 takes
         ' the typed text.
         If Combaddtext.SelectedIndex = 1 Then
-            Dim t1 As String = ""
-            Dim t2 As String = ""
             Dim c1 As Integer = texCobBox1.SelectedIndex
             Dim c2 As Integer = texCobBox2.SelectedIndex
             With Grid1
                 If c1 > -1 Then
-                    t1 = .Cell(acrow, c1 + 1).Text
-                    textname = t1
+                    textname = .Cell(acrow, c1 + 1).Text
                 End If
                 If texCobBox2.Text <> "不使用" Then
-                    t2 = .Cell(acrow, c2 + 1).Text
-                    textname = textname & textaddlj.Text & t2
+                    textname = textname & textaddlj.Text & .Cell(acrow, c2 + 1).Text
                 End If
             End With
 
@@ -441,27 +434,23 @@ Partial Public Class Form1
         Dim textname As String = ""
         ' The format text is appended directly after the name, so the item itself must carry any
         ' separator before the extension.
-        Dim equname As String = cmbFormat.SelectedItem.ToString()
+        Dim extension As String = cmbFormat.SelectedItem.ToString()
         If phonameCobBox.SelectedIndex = 0 Then
-            Dim t1 As String = ""
-            Dim t2 As String = ""
             Dim c1 As Integer = phsjCobBox1.SelectedIndex
             Dim c2 As Integer = phsjCobBox2.SelectedIndex
             With Grid1
                 If c1 > -1 Then
                     ' Combo index i maps to grid column i + 1, because column 0 of the grid is its
                     ' header column.
-                    t1 = .Cell(acrow, c1 + 1).Text
-                    textname = t1
+                    textname = .Cell(acrow, c1 + 1).Text
                 End If
                 ' The second column and the joiner are added only when the box is not set to
                 ' "不使用".
                 If phsjCobBox2.Text <> "不使用" Then
-                    t2 = .Cell(acrow, c2 + 1).Text
-                    textname = textname & textlj.Text & t2
+                    textname = textname & textlj.Text & .Cell(acrow, c2 + 1).Text
                 End If
             End With
-            textname = textname & equname
+            textname = textname & extension
             Labphname.Text = textname
             ' Besides returning the name, this sets phpathname and both labels as a side effect.
             phpathname = Path.Combine(savePath, textname)
@@ -472,7 +461,7 @@ Partial Public Class Form1
             ' A timestamp to the second separates names only when shots are at least a second
             ' apart.
             textname = textname & DateTime.Now.ToString("yyyyMMdd_HHmmss")
-            textname = textname & equname
+            textname = textname & extension
             Labphname.Text = textname
             phpathname = Path.Combine(savePath, textname)
             Labphtho.Text = phpathname
@@ -486,7 +475,7 @@ Partial Public Class Form1
                 textbhtext = IncrementNumber(textbhtext, k)
             End If
 
-            textname = textname & equname
+            textname = textname & extension
             Labphname.Text = textname
             phpathname = Path.Combine(savePath, textname)
             Labphtho.Text = phpathname
@@ -686,24 +675,12 @@ Partial Public Class Form1
     End Sub
 
     Private Sub aboutinf()
-        Dim strproname As String
-
-        Dim yxtext = "    本软件用电脑摄像头进行照相，可从电子表格提取信息进行照片自动命名、根据设置自动裁剪、自动保存。从而实现大批量快速照相。适合学校、公司、行政企事业及个人对学生、员工的照片采集。也可用于其它行业拍照收集资料和证据。"
-        If My.Application.Info.Title <> "" Then
-            strproname = My.Application.Info.Title
-        Else
-            strproname = System.IO.Path.GetFileNameWithoutExtension( _
-                My.Application.Info.AssemblyName)
-        End If
-
         Labproname.Text = "产品名称"
 
         Labproname.Text = Labproname.Text & "：" & My.Application.Info.ProductName
 
 
-        Labver.Text = "版本"
         Labver.Text = String.Format("版本： {0}", My.Application.Info.Version.ToString)
-        Labcopy.Text = ""
         Labcopy.Text = "作者：示例工作室"
         Labecomname.Text = "公司名称"
 

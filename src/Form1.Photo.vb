@@ -25,7 +25,7 @@ Partial Public Class Form1
 
 
 
-    ' 新增：优化后的新帧事件处理
+    ' 优化后的新帧事件处理
     Private Sub VideoSource_NewFrame_Optimized(sender As Object, eventArgs As AForge.Video.NewFrameEventArgs)
         ' Serializes replacing currentFrame with SafeUpdatePictureBox cloning it. frameLock must
         ' be assigned before the source starts, since SyncLock on Nothing throws.
@@ -56,7 +56,7 @@ Partial Public Class Form1
         End SyncLock
     End Sub
 
-    ' 新增：安全更新PictureBox
+    ' 安全更新PictureBox
     Private Sub SafeUpdatePictureBox()
         SyncLock frameLock
             ' The PictureBox gets its own clone, so disposing currentFrame on the next frame
@@ -70,7 +70,7 @@ Partial Public Class Form1
         End SyncLock
     End Sub
 
-    ' 添加在调用 Start() 之前，比如在 Form_Load 里
+    ' 启动前设置分辨率，在调用 Start() 之前
     Private Sub SetResolutionBeforeStart()
         Try
             Dim capabilities = videoSource.VideoCapabilities
@@ -131,7 +131,6 @@ Partial Public Class Form1
                 btnCrop.Enabled = True
                 btnSave.Enabled = True
                 btnAddText.Enabled = True
-                lblStatus1.Text = ""
                 lblStatus1.Text = "照片已捕获，可进行裁剪和保存"
             End If
         End SyncLock
@@ -221,7 +220,6 @@ Partial Public Class Form1
                 pictureBox.Image = CType(croppedImage.Clone(), Bitmap)
                 picdisBox.Image = CType(croppedImage.Clone(), Bitmap)
 
-                lblStatus1.Text = ""
                 lblStatus1.Text = "照片已裁剪 - 实际尺寸: " & croppedImage.Width & "x" & croppedImage.Height & "像素"
 
             Catch ex As Exception
@@ -234,7 +232,7 @@ Partial Public Class Form1
 
         Dim imageToSave As Bitmap = Nothing
 
-        ' 2. 判断优先级：先裁剪图，无则用原始图
+        ' 判断优先级：先裁剪图，无则用原始图
         If croppedImage IsNot Nothing Then
             imageToSave = croppedImage
         ElseIf originalCapturedImage IsNot Nothing Then
@@ -245,15 +243,13 @@ Partial Public Class Form1
         End If
 
         Try
-            ' 1. 获取保存参数
-            Dim selectedFormat As String = cmbFormat.SelectedItem.ToString()
-            Dim extension As String = selectedFormat
-            Dim filter As String = ""
+            ' 获取保存参数
+            Dim extension As String = cmbFormat.SelectedItem.ToString()
             ' The file is written to phpathname exactly. The chosen format picks the encoder, not
             ' the path's extension.
             Dim phfilenametxt As String = phpathname
 
-            ' 2. 如果文件已存在，弹出是否覆盖的询问框
+            ' 如果文件已存在，弹出是否覆盖的询问框
             If File.Exists(phfilenametxt) Then
                 Dim result As MsgBoxResult = MsgBox("已存在照片文件：" & vbCrLf & phfilenametxt & vbCrLf & " 覆盖吗？", MsgBoxStyle.YesNo)
 
@@ -264,10 +260,10 @@ Partial Public Class Form1
                 End If
             End If
 
-            ' 3. 设置原始图像的打印DPI
+            ' 设置原始图像的打印DPI
             imageToSave.SetResolution(currentDPI, currentDPI)
 
-            ' 4. 分格式保存
+            ' 分格式保存
             If extension = ".jpg" Then
                 Dim jpgEncoder As ImageCodecInfo = GetEncoder(ImageFormat.Jpeg)
                 Dim encoderParams As New EncoderParameters(1)
@@ -340,8 +336,7 @@ Partial Public Class Form1
                         Dim myFontName As String = atxtText.Font.Name
                         Dim myFontSize As Integer = CInt(atxtText.Font.Size)
                         Dim mathfont As New Font(myFontName, myFontSize)
-                        Dim textColor As Color = Color.Yellow
-                        textColor = atxtText.ForeColor
+                        Dim textColor As Color = atxtText.ForeColor
                         Dim textBrush As New SolidBrush(textColor)
 
                         Dim textSize As SizeF = g.MeasureString(atxtText.Text, mathfont)
@@ -579,7 +574,6 @@ Partial Public Class Form1
         ' Each call builds a new SettingManager over Settings.xml in the roaming application data
         ' folder and creates the folder if needed.
         _settingMgr = New SettingManager(settingsPath)
-        Dim aryString As String
 
 
         ' Key names must match what the loader reads, so renaming one loses the saved value.
@@ -593,7 +587,7 @@ Partial Public Class Form1
         groupE.AddOrUpdateItem("keyfell", cbokey.SelectedIndex)
         groupE.AddOrUpdateItem("wrfnm", cbowrfnm.SelectedIndex)
         ' Booleans are stored as the strings "True" and "False".
-        groupE.AddOrUpdateItem("wfelche", IIf(checfed.Checked = True, "True", "False"))
+        groupE.AddOrUpdateItem("wfelche", checfed.Checked.ToString())
 
         Dim groupyt As SettingGroup = _settingMgr.GetOrCreateGroup("照片剪裁")
         Dim typelb As Integer = 0
@@ -615,11 +609,11 @@ Partial Public Class Form1
         groupphname.AddOrUpdateItem("sel2", phsjCobBox2.SelectedIndex)
         groupphname.AddOrUpdateItem("ljstr", textlj.Text)
         groupphname.AddOrUpdateItem("zdytex", Texphname.Text)
-        groupphname.AddOrUpdateItem("zdyche", IIf(CheBoxadd.Checked = True, "True", "False"))
+        groupphname.AddOrUpdateItem("zdyche", CheBoxadd.Checked.ToString())
         groupphname.AddOrUpdateItem("zdyid", textbh.Text)
 
         Dim groupphadtext As SettingGroup = _settingMgr.GetOrCreateGroup("照片加文字")
-        groupphadtext.AddOrUpdateItem("addche", IIf(Chepaddtxt.Checked = True, "True", "False"))
+        groupphadtext.AddOrUpdateItem("addche", Chepaddtxt.Checked.ToString())
         groupphadtext.AddOrUpdateItem("addnr", Combaddtext.SelectedIndex)
         groupphadtext.AddOrUpdateItem("addsel1", texCobBox1.SelectedIndex)
         groupphadtext.AddOrUpdateItem("addsel2", texCobBox2.SelectedIndex)
@@ -629,11 +623,8 @@ Partial Public Class Form1
 
         groupphadtext.AddOrUpdateItem("fontsize", atxtText.Font.Size)
         groupphadtext.AddOrUpdateItem("fontname", atxtText.Font.Name)
-        Dim selectedcolor As Color = atxtText.ForeColor
-        Dim argbValue As Integer = selectedcolor.ToArgb()
         ' The color is stored as its signed ARGB integer; opaque yellow, for example, is -256.
-        aryString = argbValue.ToString
-        groupphadtext.AddOrUpdateItem("color", aryString)
+        groupphadtext.AddOrUpdateItem("color", atxtText.ForeColor.ToArgb().ToString())
 
         _settingMgr.SaveSettings()
 
